@@ -36,6 +36,7 @@ Partial Class Form1
         '
         'stIcono
         '
+        Me.stIcono.ContextMenuStrip = Me.ContextMenuStrip1
         Me.stIcono.Icon = CType(resources.GetObject("stIcono.Icon"), System.Drawing.Icon)
         Me.stIcono.Text = "Sincronizando Metales"
         Me.stIcono.Visible = True

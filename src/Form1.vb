@@ -7,8 +7,8 @@ Imports System.Data.SQLite
 Public Class Form1
   Private Const SC_MINIMIZE As Long = &HF020&
   Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-    Me.WindowState = FormWindowState.Minimized
     Me.ShowInTaskbar = False
+    Me.WindowState = FormWindowState.Minimized
     ' The first run happens at load instead of after the 60000 ms interval.
     Call Timer1_Tick(Me, e)
   End Sub
@@ -19,7 +19,7 @@ Public Class Form1
       Me.ShowInTaskbar = False
     End If
   End Sub
-  Private Sub stIcono_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles stIcono.DoubleClick
+  Private Sub stIcono_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles stIcono.DoubleClick, mnuRestaurar.Click
     Me.ShowInTaskbar = True
     Me.WindowState = FormWindowState.Normal
     stIcono.Visible = False

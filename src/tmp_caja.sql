@@ -1,0 +1,7 @@
+-- Central cash table (PostgreSQL, database dorronor), filled by Form1.tmpCaja.
+create table tmp_caja (
+  operacion text, concepto text, capital numeric, interes numeric, almacenaje numeric,
+  int_mor numeric, alm_mor numeric, penalizacion numeric, comision numeric, iva numeric,
+  usuario text, fecha date, hora time, contrato text, prenda text, referencia text,
+  tipo text, red text
+);

@@ -1,0 +1,31 @@
+Public Class TrayTests
+  <Fact>
+  Public Sub RestaurarRestoresTheWindow()
+    Using f = Started()
+      Assert.Same(f.ContextMenuStrip1, f.stIcono.ContextMenuStrip)
+      f.mnuRestaurar.PerformClick()
+      Assert.True(Pump(Function() f.WindowState = FormWindowState.Normal))
+      Assert.True(f.ShowInTaskbar)
+      Assert.False(f.stIcono.Visible)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub MinimizeMessageGoesToTray()
+    Using f = Started()
+      f.mnuRestaurar.PerformClick()
+      Dim m = Message.Create(f.Handle, &H112, New IntPtr(&HF020), IntPtr.Zero)
+      GetType(prendario_st.Form1).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {m})
+      Assert.True(f.stIcono.Visible)
+      Assert.False(f.ShowInTaskbar)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub Button1ClosesTheForm()
+    Using f = Started()
+      f.Button1.PerformClick()
+      Assert.True(f.IsDisposed)
+    End Using
+  End Sub
+End Class
