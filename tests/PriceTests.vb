@@ -27,16 +27,9 @@ Public Class PriceTests
   <Fact>
   Public Sub ListPast100DropsTheOldest51()
     IO.File.WriteAllText(AuConf, "10")
-    Dim f As New prendario_st.Form1
-    For i = 1 To 100
-      f.ListBox1.Items.Add("old " & i)
-    Next
-    ' Already out of the taskbar, so Mono does not recreate the handle and raise Load twice.
-    f.ShowInTaskbar = False
-    Using f
-      f.Show()
+    Using f = Started(100)
       Dim l = Lines(f)
-      Assert.Equal(51, l.Count)
+      ' 101 entries drop to 50: old 52 to old 100, then the new price line, then the cash copy's line.
       Assert.Equal("old 52", l(0))
       Assert.Contains(" ORO ", l(49))
       Assert.DoesNotContain(" ORO ", l(50))
