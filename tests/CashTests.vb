@@ -10,11 +10,11 @@ Public Class CashTests
   Public Sub New()
     SaveSetting("prendario", "keys", "server", "127.0.0.1")
     SaveSetting("Prendario", "keys", "home", Home)
-    Central_("delete from tmp_caja")
-    Central_("insert into tmp_caja (usuario, concepto) values (@u, 'STALE')")
+    CentralQuery("delete from tmp_caja")
+    CentralQuery("insert into tmp_caja (usuario, concepto) values (@u, 'STALE')")
   End Sub
 
-  Private Function Central_(sql As String) As Object
+  Private Function CentralQuery(sql As String) As Object
     Using cnn As New NpgsqlConnection(Central), cmd As New NpgsqlCommand(sql, cnn)
       cmd.Parameters.AddWithValue("@u", User)
       cnn.Open()
@@ -43,10 +43,10 @@ Public Class CashTests
     Using f = Started()
       Assert.Contains("Caja OK", Lines(f))
     End Using
-    Assert.Equal(2L, Central_("select count(*) from tmp_caja"))
+    Assert.Equal(2L, CentralQuery("select count(*) from tmp_caja"))
     Assert.Equal("E|EMPENO|1500.5|120|30|0|0|0|10|25.6|" & User & "|2026-12-15|10:30:00|C-1001|ANILLO ORO 14K|R1|E|N;" &
                  "D|DESEMPENO|99.99|120|30|0|0|0|10|25.6|" & User & "|2026-12-14|18:05:00|C-1002|ANILLO ORO 14K|R1|E|N",
-                 Central_("select string_agg(concat_ws('|', operacion, concepto, capital, interes, almacenaje, int_mor, alm_mor, penalizacion, " &
+                 CentralQuery("select string_agg(concat_ws('|', operacion, concepto, capital, interes, almacenaje, int_mor, alm_mor, penalizacion, " &
                           "comision, iva, usuario, fecha, hora, contrato, prenda, referencia, tipo, red), ';' order by contrato) from tmp_caja"))
   End Sub
 
@@ -57,6 +57,6 @@ Public Class CashTests
       Assert.DoesNotContain("Caja OK", l)
       Assert.Contains(l, Function(x) Not x.Contains(" ORO "))
     End Using
-    Assert.Equal(1L, Central_("select count(*) from tmp_caja where concepto = 'STALE'"))
+    Assert.Equal(1L, CentralQuery("select count(*) from tmp_caja where concepto = 'STALE'"))
   End Sub
 End Class

@@ -20,11 +20,7 @@ Module Harness
   Function Pump(condition As Func(Of Boolean)) As Boolean
     Dim limit = Now.AddSeconds(10)
     Do Until condition() OrElse Now > limit
-      Try
-        Application.DoEvents()
-      Catch ex As ObjectDisposedException
-        ' Mono may still queue a message for a form that an earlier test closed.
-      End Try
+      Application.DoEvents()
       Threading.Thread.Sleep(20)
     Loop
     Return condition()
