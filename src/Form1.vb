@@ -6,6 +6,7 @@ Imports System.Data.SQLite
 
 Public Class Form1
   Private Const SC_MINIMIZE As Long = &HF020&
+  Private Const WM_SYSCOMMAND As Integer = &H112
   Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     Me.ShowInTaskbar = False
     Me.WindowState = FormWindowState.Minimized
@@ -14,7 +15,7 @@ Public Class Form1
   End Sub
   Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
     MyBase.WndProc(m)
-    If m.WParam.ToInt32 = SC_MINIMIZE Then
+    If m.Msg = WM_SYSCOMMAND AndAlso (m.WParam.ToInt64 And &HFFF0) = SC_MINIMIZE Then
       stIcono.Visible = True
       Me.ShowInTaskbar = False
     End If
@@ -74,7 +75,10 @@ Public Class Form1
         _cnnL.Close ()
       End Using
     End Using
-    Using _cnn As New NpgsqlConnection (_csb.ConnectionString)
+    ' The delete and the inserts commit together, so a failed insert leaves the central rows as they were.
+    Using _ts As New Transactions.TransactionScope (Transactions.TransactionScopeOption.Required,
+                                                    New Transactions.TransactionOptions With {.IsolationLevel = Transactions.IsolationLevel.ReadCommitted}),
+          _cnn As New NpgsqlConnection (_csb.ConnectionString)
       ' This delete always runs, even when the local table is empty. In that case the user's
       ' central rows are removed and nothing replaces them.
       Using _cmm As New NpgsqlCommand ("delete from tmp_caja where usuario =@user",_cnn)
@@ -119,6 +123,7 @@ Public Class Form1
           _cnn.Close ()
         Next
       End Using
+      _ts.Complete ()
     End Using
   End Sub
 

@@ -14,8 +14,11 @@ Public Class TrayTests
   Public Sub MinimizeMessageGoesToTray()
     Using f = Started()
       f.mnuRestaurar.PerformClick()
-      Dim m = Message.Create(f.Handle, &H112, New IntPtr(&HF020), IntPtr.Zero)
-      GetType(prendario_st.Form1).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {m})
+      Dim wndProc = GetType(prendario_st.Form1).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+      ' A menu command whose id is the minimize code is not a minimize.
+      wndProc.Invoke(f, {Message.Create(f.Handle, &H111, New IntPtr(&HF020), IntPtr.Zero)})
+      Assert.False(f.stIcono.Visible)
+      wndProc.Invoke(f, {Message.Create(f.Handle, &H112, New IntPtr(&HF020), IntPtr.Zero)})
       Assert.True(f.stIcono.Visible)
       Assert.False(f.ShowInTaskbar)
     End Using
