@@ -33,10 +33,10 @@ Public Class Form1
     Dim _path As String = Application.StartupPath
     _path = My.Computer.FileSystem.CombinePath(_path, "AU.conf")
     Try
-      Dim x As String = System.IO.File.ReadAllText(_path)
+      Dim _precio As String = System.IO.File.ReadAllText(_path)
       SaveSetting("prendario", "save", "precio", "")
       ' Val takes only the leading number, so unreadable text is logged as zero currency.
-      ListBox1.Items.Add(Now.ToString & " ORO " & Val(x).ToString("C2"))
+      ListBox1.Items.Add(Now.ToString & " ORO " & Val(_precio).ToString("C2"))
       Dim z As Integer
       ' Once the list passes 100 entries, 51 of the oldest are removed, so 101 entries drop to 50.
       If Me.ListBox1.Items.Count > 100 Then
@@ -96,27 +96,27 @@ Public Class Form1
                                        "int_mor,alm_mor,penalizacion,comision,iva,usuario,fecha,hora,"&
                                        "contrato,prenda,referencia,tipo,red) values(@op,@conc,@cap,@int,@alm,"&
                                        "@int_m,@alm_m,@pena,@comi,@iva,@usuario,@fecha,@hora,@cont,@pren,@ref,@tipo,@red)",_cnn)
-        For Each _fw As DataRow In _tbl.Rows
+        For Each _fila As DataRow In _tbl.Rows
           With _cmm.Parameters
             .Clear
-            .AddWithValue ("@op",_fw("operacion"))
-            .AddWithValue ("@conc",_fw("concepto"))
-            .AddWithValue ("@cap",_fw("capital"))
-            .AddWithValue ("@int",_fw("interes"))
-            .AddWithValue ("@alm",_fw("almacenaje"))
-            .AddWithValue ("@int_m",_fw("int_mor"))
-            .AddWithValue ("@alm_m",_fw("alm_mor"))
-            .AddWithValue ("@pena",_fw("penalizacion"))
-            .AddWithValue ("@comi",_fw("comision"))
-            .AddWithValue ("@iva",_fw("iva"))
-            .AddWithValue ("@usuario",_fw("usuario"))
-            .AddWithValue ("@fecha",_fw("fecha"))
-            .AddWithValue ("@hora",_fw("hora"))
-            .AddWithValue ("@cont",_fw("contrato"))
-            .AddWithValue ("@pren",_fw("prenda"))
-            .AddWithValue ("@ref",_fw("referencia"))
-            .AddWithValue ("@tipo",_fw("tipo"))
-            .AddWithValue ("@red",_fw("red"))
+            .AddWithValue ("@op",_fila("operacion"))
+            .AddWithValue ("@conc",_fila("concepto"))
+            .AddWithValue ("@cap",_fila("capital"))
+            .AddWithValue ("@int",_fila("interes"))
+            .AddWithValue ("@alm",_fila("almacenaje"))
+            .AddWithValue ("@int_m",_fila("int_mor"))
+            .AddWithValue ("@alm_m",_fila("alm_mor"))
+            .AddWithValue ("@pena",_fila("penalizacion"))
+            .AddWithValue ("@comi",_fila("comision"))
+            .AddWithValue ("@iva",_fila("iva"))
+            .AddWithValue ("@usuario",_fila("usuario"))
+            .AddWithValue ("@fecha",_fila("fecha"))
+            .AddWithValue ("@hora",_fila("hora"))
+            .AddWithValue ("@cont",_fila("contrato"))
+            .AddWithValue ("@pren",_fila("prenda"))
+            .AddWithValue ("@ref",_fila("referencia"))
+            .AddWithValue ("@tipo",_fila("tipo"))
+            .AddWithValue ("@red",_fila("red"))
           End With
           _cnn.Open ()
           _cmm.ExecuteNonQuery ()
